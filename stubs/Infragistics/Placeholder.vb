@@ -1,0 +1,2 @@
+Namespace Infragistics.Win.UltraWinGrid
+End Namespace
