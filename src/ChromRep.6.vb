@@ -266,7 +266,7 @@ Partial Public Class ChromRep
             ' Keeps at most 7 digits after the decimal point, e.g. "0.123456789" gives IndexOf 1,
             ' 1 + 8 = 9, and so "0.1234567". With no "." IndexOf is -1, so only the first 7
             ' characters are kept.
-            stbMain_Conc.Text = sConc.Substring(0, Min(sConc.Length, sConc.IndexOf(".") + 8)) & " " & sConcUnits
+            stbMain_Conc.Text = sConc.Substring(0, Math.Min(sConc.Length, sConc.IndexOf(".") + 8)) & " " & sConcUnits
         Catch ex As Exception
             stbMain_Time.Text = "-"
             stbMain_Conc.Text = "-"

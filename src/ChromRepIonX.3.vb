@@ -6,6 +6,193 @@ Partial Public Class ChromRepIonX
     Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
+    ''' Captures the inlet and outlet histories over the communication interval into darrData, in
+    ''' the same layout as ChromRep but in equivalents. The column's counter ion is left out, so
+    ''' the k-th component here is the k-th component that is not the counter ion.
+    ''' </summary>
+    Private Function GetData(ByRef dStartTime As Double, ByRef dEndTime As Double) As Boolean
+        Try
+
+            oApp.MSG("  Data capture...")
+            System.Windows.Forms.Application.DoEvents()
+
+            GetData = False
+            If oStrmIn Is Nothing Or oStrmOut Is Nothing Then Exit Function
+            sCounterIon = oFlow.Blocks(sColumnIndex).Counter_Ion.Value
+            Dim oItem As Object
+            Dim oComps As New Collection
+            For Each oItem In oFlow.ComponentList.Components
+                If Not oItem Like sCounterIon Then oComps.Add(oItem)
+            Next
+            lNumComps = oComps.Count
+            dComInt = oSim.CommunicationInterval
+            ' A zero interval would divide by zero below, so capture stops and returns False.
+            If dComInt = 0 Then Exit Function
+            dCStartTime = dComInt * (Int(dStartTime / dComInt))
+            dCEndTime = dComInt * (Int(dEndTime / dComInt))
+            lNumPoints = Int((dCEndTime - dCStartTime) / dComInt) + 1
+            ' Column 0 is time, then quantity, volume and total concentration, lNumComps columns
+            ' each of component quantity, concentration and purity, and last the flow rate. The
+            ' third index is 1 for inlet and 2 for outlet.
+            ReDim darrData(lNumPoints, 4 + 3 * lNumComps, 2)
+            ReDim sarrCompNames(lNumComps)
+            Dim oStream As Object
+            Dim I, C, Z, K As Integer
+            Dim dTempVal1 As Double
+            Dim dTempVal2 As Double
+            Dim dTempTotal As Double
+            Dim bNow As Boolean
+            Dim bNext As Boolean
+            Dim darrTempData(lNumPoints, 2) As Double
+            Dim darrTempPeak(2) As Double
+            ReDim darrPeak(lNumComps, 2, 0)
+            ReDim darrCompPurity(lNumComps)
+            ReDim barrExComp(lNumComps)
+
+            For K = 1 To lNumComps
+                sarrCompNames(K) = oComps(K)
+                darrCompPurity(K) = ControlContext.ReportPurity(oComps(K)).Value
+                barrExComp(K) = ControlContext.ReportExComp(oComps(K)).Value
+            Next
+
+            oApp.MSG("    Start time = " & dCStartTime)
+            oApp.MSG("    End time = " & dCEndTime)
+            oApp.MSG("    Communication interval = " & dComInt)
+            oApp.MSG("    Number points = " & lNumPoints)
+            oApp.MSG("    Column block = " & sColumnIndex)
+            oApp.MSG("    Counter ion = " & sCounterIon)
+            oApp.MSG("    Input stream = " & oStrmIn.GetPath)
+            oApp.MSG("    Output stream = " & oStrmOut.GetPath)
+            System.Windows.Forms.Application.DoEvents()
+
+            For Z = 1 To 2
+                oStream = IIf(Z = 1, oStrmIn, oStrmOut)
+                System.Windows.Forms.Application.DoEvents()
+                For I = 1 To lNumPoints
+                    darrData(I, 0, Z) = dCStartTime + (I - 1) * dComInt
+                Next
+                CaptureHistory(oStream.Total_Eq.History, sEqUnits, 1, Z)
+                CaptureHistory(oStream.Total_Material.History, sVolUnits, 2, Z)
+                CaptureHistory(oStream.Total_Concentration.History, sConcUnits, 3, Z)
+
+                For K = 1 To lNumComps
+                    ' Excluded components keep the zeros from ReDim in their quantity,
+                    ' concentration and purity columns.
+                    If Not barrExComp(K) Then
+                        CaptureHistory(oStream.Total_Component(oComps(K)).History, sEqUnits, 3 + K, Z)
+                        C = 3 + lNumComps + K
+                        CaptureHistory(oStream.C(oComps(K)).History, sConcUnits, C, Z)
+                        'blank tailings below a fraction of the component's own maximum
+                        dTempVal1 = 0
+                        For I = 1 To lNumPoints
+                            If darrData(I, C, Z) > dTempVal1 Then dTempVal1 = darrData(I, C, Z)
+                        Next
+                        For I = 1 To lNumPoints
+                            If darrData(I, C, Z) < dTempVal1 * dZeroConc Then darrData(I, C, Z) = 0
+                        Next
+                        ' Peak bounds come only from the outlet: bNow while rising, bNext while
+                        ' falling, dTempVal1 the running extreme and dTempVal2 its time.
+                        dTempVal1 = 0
+                        dTempVal2 = 0
+                        bNow = False
+                        bNext = False
+                        darrPeak(K, 1, 0) = 0
+                        If Z = 2 Then
+                            For I = 1 To lNumPoints
+                                If darrData(I, C, Z) > dTempVal1 And Not bNext Then 'rising
+                                    bNow = True
+                                    dTempVal2 = darrData(I, 0, Z)
+                                    dTempVal1 = darrData(I, C, Z)
+                                ElseIf bNow And darrData(I, C, Z) < dTempVal1 And darrData(I, C, Z) > dZeroConc Then 'end of a peak - save bounds
+                                    darrPeak(K, 1, 0) = darrPeak(K, 1, 0) + 1
+                                    If UBound(darrPeak, 3) < darrPeak(K, 1, 0) Then
+                                        ReDim Preserve darrPeak(lNumComps, 2, darrPeak(K, 1, 0))
+                                    End If
+                                    darrPeak(K, 1, darrPeak(K, 1, 0)) = dTempVal2 - dComInt
+                                    darrPeak(K, 2, darrPeak(K, 1, 0)) = dTempVal2 + 2 * dComInt
+                                    bNow = False
+                                    bNext = True
+                                    dTempVal2 = darrData(I, 0, Z)
+                                    dTempVal1 = darrData(I, C, Z)
+                                ElseIf bNext And darrData(I, C, Z) < dTempVal1 Then 'still falling
+                                    dTempVal2 = darrData(I, 0, Z)
+                                    dTempVal1 = darrData(I, C, Z)
+                                ElseIf bNext And darrData(I, C, Z) > dTempVal1 Then 'begin new set
+                                    bNext = False
+                                    bNow = True
+                                    dTempVal2 = darrData(I, 0, Z)
+                                    dTempVal1 = darrData(I, C, Z)
+                                End If
+                            Next
+                        End If
+                    End If
+                Next
+
+                'purity: each included component's share of the included concentrations
+                For I = 1 To lNumPoints
+                    dTempTotal = 0
+                    For K = 1 To lNumComps
+                        If Not barrExComp(K) Then dTempTotal = dTempTotal + darrData(I, 3 + lNumComps + K, Z)
+                    Next
+                    For K = 1 To lNumComps
+                        If Not barrExComp(K) And dTempTotal > 0 Then
+                            darrData(I, 3 + 2 * lNumComps + K, Z) = darrData(I, 3 + lNumComps + K, Z) / dTempTotal
+                        End If
+                    Next
+                Next
+
+                CaptureHistory(oStream.F.History, sFlowUnits, 4 + 3 * lNumComps, Z)
+            Next Z
+
+            'refine the peaks of the included components to their tops
+            lMaxNumPeak = 0
+            For K = 1 To lNumComps
+                If Not barrExComp(K) Then
+                    If darrPeak(K, 1, 0) > lMaxNumPeak Then lMaxNumPeak = darrPeak(K, 1, 0)
+                    For I = 1 To lNumPoints
+                        darrTempData(I, 1) = darrData(I, 0, 2)
+                        darrTempData(I, 2) = darrData(I, 3 + lNumComps + K, 2)
+                    Next
+                    For I = 1 To darrPeak(K, 1, 0)
+                        ' Coarse lower bound, half the width between the bounds, coarse upper bound.
+                        If GoldenSection(darrPeak(K, 1, I), (darrPeak(K, 2, I) - darrPeak(K, 1, I)) / 2, _
+                         darrPeak(K, 2, I), darrTempData, dSolTol, lMaxIter, True, False, darrTempPeak) Then
+                            darrPeak(K, 1, I) = darrTempPeak(1)
+                            darrPeak(K, 2, I) = darrTempPeak(2)
+                        Else
+                            darrPeak(K, 1, I) = 0
+                            darrPeak(K, 2, I) = 0
+                        End If
+                    Next
+                End If
+            Next
+            oApp.MSG("  Data capture completed")
+            System.Windows.Forms.Application.DoEvents()
+
+            'calculate peak areas (only Z=2)
+            GetData = BuildArea() And BuildPurity()
+
+        Catch ex As Exception
+            DisplayError("GetData")
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Reads one history in the given units into column C of darrData for stream Z. Values above
+    ''' 9.9E+27 are not available: they take the previous point's value, or 0 at the first point.
+    ''' </summary>
+    Private Sub CaptureHistory(ByVal oReportProperty As Object, ByVal sUnits As String, ByVal C As Integer, ByVal Z As Integer)
+        Dim I As Integer
+        oReportProperty.Units = sUnits
+        For I = 1 To lNumPoints
+            darrData(I, C, Z) = oReportProperty.AtTime(darrData(I, 0, Z))
+            If darrData(I, C, Z) > 9.9E+27 Then
+                darrData(I, C, Z) = IIf(I = 1, 0, darrData(I - 1, C, Z))
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Returns True on success. Any exception is reported through DisplayError and leaves the
     ''' result False. darrData, darrCompPurity (in percent) and barrExComp must already be filled.
     ''' </summary>

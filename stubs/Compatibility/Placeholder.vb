@@ -1,2 +1,0 @@
-Namespace Microsoft.VisualBasic.Compatibility.VB6
-End Namespace
