@@ -167,6 +167,8 @@ Partial Public Class ChromRep
 
     Public Sub PressKey(ByVal keyCode As Byte)
         ' Sends a key down and then a key up, both flagged as an extended key.
+        ' Where user32 does not exist (Mono), the grid has already started the edit with the key.
+        On Error Resume Next
         keybd_event(keyCode, &H45, 1, 0)
         keybd_event(keyCode, &H45, 3, 0)
     End Sub

@@ -316,7 +316,7 @@ Partial Public Class ChromRepIonX
                                 ' All rows are selected so the grid copy takes the whole table.
                                 ' The selection is cleared afterwards.
                                 grdMain.Selected.Rows.AddRange(CType(grdMain.Rows.All, Infragistics.Win.UltraWinGrid.UltraGridRow()))
-                                grdMain.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.Copy)
+                                grdMain.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.CopyWithHeaders)
                                 grdMain.Selected.Rows.Clear()
                             Case 2
                                 General.CopyWindow(fraMain.Handle.ToInt32)
@@ -382,6 +382,8 @@ Partial Public Class ChromRepIonX
         'Used to press any key on the keyboard not just those with chars(unicode 32- 127)
         Const KEYEVENTF_EXTENDEDKEY As Integer = &H1
         Const KEYEVENTF_KEYUP As Integer = &H2
+        ' Where user32 does not exist (Mono), the grid has already started the edit with the key.
+        On Error Resume Next
         keybd_event(keyCode, &H45, KEYEVENTF_EXTENDEDKEY, 0)
         keybd_event(keyCode, &H45, KEYEVENTF_EXTENDEDKEY Or KEYEVENTF_KEYUP, 0)
     End Sub

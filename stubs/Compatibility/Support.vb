@@ -8,12 +8,15 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         Private Const TwipsPerInch As Double = 1440
 
-        ''' <summary>The text of the item at index of a list or combo box.</summary>
+        ''' <summary>
+        ''' The text of the item at index of a list or combo box; "" for an index that names no
+        ''' item, such as the -1 of a list with nothing selected.
+        ''' </summary>
         Public Function GetItemString(ByVal list As ListControl, ByVal index As Integer) As String
-            Dim combo As ComboBox = TryCast(list, ComboBox)
-            If combo IsNot Nothing Then Return combo.GetItemText(combo.Items(index))
-            Dim box As ListBox = CType(list, ListBox)
-            Return box.GetItemText(box.Items(index))
+            Dim items As IList
+            If TypeOf list Is ComboBox Then items = CType(list, ComboBox).Items Else items = CType(list, ListBox).Items
+            If index < 0 Or index >= items.Count Then Return ""
+            Return list.GetItemText(items(index))
         End Function
 
         ''' <summary>A copy of the array, of the same type and bounds.</summary>

@@ -1,2 +1,0 @@
-Namespace Infragistics.Win.UltraWinGrid
-End Namespace
