@@ -1,0 +1,32 @@
+Imports Infragistics.Win.UltraWinGrid
+Imports Infragistics.Win.UltraWinChart
+
+''' <summary>
+''' The jobs of the report, each as its user does it, on both controls through the host stand-in.
+''' </summary>
+Public Class JobTests
+    Implements IDisposable
+
+    Private frm As Form
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If frm IsNot Nothing Then frm.Dispose()
+    End Sub
+
+    <Theory, InlineData("ChromRep", "A", 5, "g/l"), InlineData("ChromRepIonX", "Na", 7, "eq/l")>
+    Public Sub OpenReport_ListsColumnsDrawsTheCurvesAndFillsTheTable(ByVal sControl As String, ByVal sFirst As String, ByVal dPeak As Double, ByVal sConc As String)
+        Dim sLog As String = HostLog(Sub() frm = Open(sControl, Sample(sControl)))
+        Assert.Contains("Table generation completed", sLog)
+        Dim cboMain As ComboBox = Find(Of ComboBox)(frm, "cboMain")
+        Assert.Equal(cboMain.Items(0), cboMain.Text)
+        Assert.Contains("S1", Find(Of ComboBox)(frm, "cboStream").Text)
+        Dim cht As UltraChart = Find(Of UltraChart)(frm, "chtMain")
+        Assert.True(cht.Visible)
+        Assert.Equal(Components(frm).Count, cht.CompositeChart.ChartLayers.Count)
+        Assert.Equal(sFirst, Components(frm)(0))
+        Assert.Equal(dPeak, CDbl(Cell(frm, "Peak 1 time (min)", sFirst)), 2)
+        Assert.NotNull(CellOf(frm, "Peak 1 concentration (" & sConc & ")", sFirst))
+        Assert.False(Find(Of Label)(frm, "lblError").Visible)
+    End Sub
+
+End Class
