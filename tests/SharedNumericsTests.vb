@@ -90,49 +90,25 @@ Public Class SharedNumericsTests
         Dim lValue As Integer = 100
 
         box.Text = "99.5"
-        Assert.Equal(0, Answered(Sub() Assert.True(General.ValidDouble(box, 0, 100, dValue, "Purity"))))
+        Assert.Equal(0, Dialogs(Sub() Assert.True(General.ValidDouble(box, 0, 100, dValue, "Purity"))).Count)
         Assert.Equal(99.5, dValue)
-        Assert.Equal(0, Answered(Sub() Assert.False(General.ValidDouble(box, 0, 100, dValue, "Purity"))))
+        Assert.Equal(0, Dialogs(Sub() Assert.False(General.ValidDouble(box, 0, 100, dValue, "Purity"))).Count)
 
         For Each sText As String In {"150", "-1", "abc"}
             box.Text = sText
-            Assert.Equal(1, Answered(Sub() Assert.False(General.ValidDouble(box, 0, 100, dValue, "Purity"))))
+            Assert.Equal(1, Dialogs(Sub() Assert.False(General.ValidDouble(box, 0, 100, dValue, "Purity"))).Count)
             Assert.Equal(99.5, dValue)
         Next
 
         box.Text = "250"
-        Assert.Equal(0, Answered(Sub() Assert.True(General.ValidLong(box, 10, 5000, lValue, "Options"))))
+        Assert.Equal(0, Dialogs(Sub() Assert.True(General.ValidLong(box, 10, 5000, lValue, "Options"))).Count)
         Assert.Equal(250, lValue)
         For Each sText As String In {"12.5", "5", "x"}
             box.Text = sText
-            Assert.Equal(1, Answered(Sub() Assert.False(General.ValidLong(box, 10, 5000, lValue, "Options"))))
+            Assert.Equal(1, Dialogs(Sub() Assert.False(General.ValidLong(box, 10, 5000, lValue, "Options"))).Count)
             Assert.Equal(250, lValue)
         Next
     End Sub
-
-    ' Runs the action and closes each message box it opens; gives the number of boxes answered.
-    Private Shared Function Answered(ByVal action As Action) As Integer
-        Dim iCount As Integer = 0
-        Dim oOpen As New List(Of Form)
-        For Each f As Form In Application.OpenForms
-            oOpen.Add(f)
-        Next
-        Using tmr As New Timer With {.Interval = 200}
-            AddHandler tmr.Tick, Sub()
-                                     Dim oBoxes As New List(Of Form)
-                                     For Each f As Form In Application.OpenForms
-                                         If Not oOpen.Contains(f) AndAlso f.Visible Then oBoxes.Add(f)
-                                     Next
-                                     For Each f As Form In oBoxes
-                                         iCount += 1
-                                         f.Close()
-                                     Next
-                                 End Sub
-            tmr.Start()
-            action()
-        End Using
-        Return iCount
-    End Function
 
     <Fact>
     Public Sub IntegralPurity_NelderMeadFindsTheWidestCutThatReachesThePurity()
