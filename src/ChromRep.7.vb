@@ -17,6 +17,7 @@ Partial Public Class ChromRep
         Dim sVersion1 As String
         Dim sVersion2 As String
         Dim regKey As RegistryKey
+        Dim bWasUpdate As Boolean
 
         ' With no units listed there is nothing to report on, so the settings read and the display
         ' are both skipped.
@@ -88,7 +89,12 @@ Partial Public Class ChromRep
                             bOutChecked = True
                             For i = 1 To cboStream.Items.Count
                                 If VB6.GetItemString(cboStream, i - 1) Like oStrmOut.GetPath Then
+                                    ' Mono raises SelectedIndexChanged on a removal: bUpdate keeps it
+                                    ' from redisplaying in the middle of this display.
+                                    bWasUpdate = bUpdate
+                                    bUpdate = True
                                     cboStream.Items.RemoveAt(i - 1)
+                                    bUpdate = bWasUpdate
                                     Exit For
                                 End If
                             Next

@@ -79,9 +79,8 @@ Partial Public Class ChromRepIonX
         Try
             stbMain_Time.Text = e.Primitive.Value(0) & " " & sTimeUnits
             ' Keeps the text up to seven digits past the decimal point, e.g. "0.123456789" becomes
-            ' "0.1234567". Any exception here, including a string too short for that cut, leaves
-            ' both labels at "-".
-            stbMain_Conc.Text = e.Primitive.Value(1).ToString.Substring(0, e.Primitive.Value(1).ToString.IndexOf(".") + 8) & " " & sConcUnits
+            ' "0.1234567"; a shorter text is kept whole. Any exception here leaves both labels at "-".
+            stbMain_Conc.Text = e.Primitive.Value(1).ToString.Substring(0, Math.Min(e.Primitive.Value(1).ToString.Length, e.Primitive.Value(1).ToString.IndexOf(".") + 8)) & " " & sConcUnits
         Catch ex As Exception
             stbMain_Time.Text = "-"
             stbMain_Conc.Text = "-"
@@ -91,6 +90,9 @@ Partial Public Class ChromRepIonX
         'This occurs when the mouse moves out of object key is cached by charting function
         stbMain_Time.Text = "-"
         stbMain_Conc.Text = "-"
+    End Sub
+    Private Sub F1_overall(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+        General.CallHelp2(ControlContext, sHelpFile, lHelpID, sHelpWin)
     End Sub
     Private Sub cboMain_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboMain.SelectedIndexChanged
         If bUpdate Then Exit Sub
@@ -125,6 +127,7 @@ Partial Public Class ChromRepIonX
         Dim sVerMajor As String
         Dim sVerMinor As String
         Dim oReg As Microsoft.Win32.RegistryKey
+        Dim bWasUpdate As Boolean
 
         ' With no columns listed there is nothing to display.
         If cboMain.Items.Count = 0 Then Exit Sub
@@ -196,7 +199,12 @@ Partial Public Class ChromRepIonX
                                 If GetItemString(cboStream, lCount - 1) Like oStrmOut.GetPath Then
                                     ' The column's outlet stream is taken out of the stream list,
                                     ' so only the other streams stay selectable.
+                                    ' Mono raises SelectedIndexChanged on a removal: bUpdate keeps it
+                                    ' from redisplaying in the middle of this display.
+                                    bWasUpdate = bUpdate
+                                    bUpdate = True
                                     cboStream.Items.RemoveAt(lCount - 1)
+                                    bUpdate = bWasUpdate
                                     Exit For
                                 End If
                             Next lCount

@@ -63,7 +63,7 @@ Partial Class ChromRepIonX
         Me.SplitContainer1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.SplitContainer1.Location = New System.Drawing.Point(4, 60)
+        Me.SplitContainer1.Location = New System.Drawing.Point(4, 76)
         Me.SplitContainer1.Name = "SplitContainer1"
         Me.SplitContainer1.Orientation = System.Windows.Forms.Orientation.Horizontal
         '
@@ -74,7 +74,7 @@ Partial Class ChromRepIonX
         'SplitContainer1.Panel2
         '
         Me.SplitContainer1.Panel2.Controls.Add(Me.grdMain)
-        Me.SplitContainer1.Size = New System.Drawing.Size(517, 461)
+        Me.SplitContainer1.Size = New System.Drawing.Size(517, 445)
         Me.SplitContainer1.SplitterDistance = 264
         Me.SplitContainer1.TabIndex = 17
         '

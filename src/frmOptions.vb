@@ -44,13 +44,13 @@ Friend Class frmOptions
 		' Only the change flag is cleared here; the stored fields keep any entries accepted before
 		' Cancel.
 		bDirty = False
-		Me.Hide()
+		Me.Close()
 	End Sub
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
-		' The form is hidden, not closed, so the instance and its getters stay usable after the
+		' Closing a modal form only hides it, so the instance and its getters stay usable after the
 		' dialog goes away.
-		Me.Hide()
+		Me.Close()
 	End Sub
 	
 	''' <summary>

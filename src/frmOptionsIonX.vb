@@ -38,15 +38,15 @@ Friend Class frmOptionsIonX
 		' This is the only difference from OK. Values already accepted by the field handlers stay
 		' in the members, and only the dirty flag is reset.
 		bDirty = False
-		Me.Hide()
+		Me.Close()
 	End Sub
 
 	'------------------------------------------------------------------------------------
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
-		' The form is hidden rather than closed, so the getters can still be read after it
+		' Closing a modal form only hides it, so the getters can still be read after it
 		' returns. Clicking the button takes focus first, so the edited box has already run its
 		' Leave check.
-		Me.Hide()
+		Me.Close()
 	End Sub
 
 	'---------------------------------------------------------------------------

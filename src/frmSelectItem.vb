@@ -40,7 +40,7 @@ Friend Class frmSelectItem
     Private Sub CancelButton_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CancelButton_Renamed.Click
 
         m_bCancel = True
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub Form_Initialize_Renamed()
@@ -59,7 +59,7 @@ Friend Class frmSelectItem
 
     Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
         m_bCancel = False
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub optSelectItem_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optSelectItem.CheckedChanged

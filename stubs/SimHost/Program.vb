@@ -27,6 +27,14 @@ Public Module Program
         Dim frmHost As New Form
         oReport.Dock = DockStyle.Fill
         frmHost.Controls.Add(oReport)
+        ' Windows asks the focused window for help on F1 (WM_HELP); Mono does not, so the host
+        ' window asks its report as Windows would.
+        frmHost.KeyPreview = True
+        AddHandler frmHost.KeyDown, _
+            Sub(sender As Object, e As KeyEventArgs)
+                If e.KeyCode = Keys.F1 Then GetType(Control).GetMethod("OnHelpRequested", _
+                    Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oReport, New Object() {New HelpEventArgs(Cursor.Position)})
+            End Sub
         frmHost.Show()
         oReport.OCXhWnd = frmHost.Handle.ToInt32()
         oReport.ControlContext = HostContext.FromFile(sFile)
