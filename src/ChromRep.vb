@@ -3,10 +3,8 @@ Option Explicit On
 
 Imports System.Runtime.InteropServices
 Imports System.ComponentModel
-<System.Runtime.InteropServices.ClassInterface(
-    System.Runtime.InteropServices.ClassInterfaceType.None),
-   System.Runtime.InteropServices.Guid("98DF07E6-9078-417a-883F-F1CC64A45834"),
-   System.Runtime.InteropServices.ProgId("ChromRep380.ChromRep"),
+<System.Runtime.InteropServices.ProgId("ChromRep380.ChromRep"),
+   ComClass("98DF07E6-9078-417a-883F-F1CC64A45834", "6E660E67-6133-457c-B9AD-2C9AFA177207", "C970B246-17CC-4746-9E12-852F726D358B"),
    ToolboxBitmap(GetType(ChromRep), "ChromRep.ToolboxBitmap"),
    Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class ChromRep
