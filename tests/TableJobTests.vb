@@ -2,7 +2,7 @@ Imports Infragistics.Win.UltraWinGrid
 Imports Infragistics.Win.UltraWinChart
 
 ''' <summary>
-''' The jobs of the column and stream lists and of the table (PLAN.md jobs 2 to 7 and 17), each as
+''' The jobs of the column and stream lists and of the table (jobs 2 to 7 and 17), each as
 ''' its user does it: choosing in the lists, typing in the table's cells, choosing Yes or No.
 ''' </summary>
 Public Class TableJobTests

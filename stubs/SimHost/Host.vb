@@ -49,7 +49,7 @@ Public Class HostContext
     End Sub
 
     ''' <summary>
-    ''' Reads a flowsheet file (format in PLAN.md: one keyword and its values a line, # starts a
+    ''' Reads a flowsheet file (format in README.md: one keyword and its values a line, # starts a
     ''' comment, a history's rows follow its keyword up to a blank line or the next keyword) and
     ''' returns the context the host would hand to a report opened on it.
     ''' </summary>

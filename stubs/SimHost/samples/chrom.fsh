@@ -1,4 +1,4 @@
-# Sample flowsheet of the host stand-in (format: PLAN.md): two chromatography columns.
+# Sample flowsheet of the host stand-in (format: README.md): two chromatography columns.
 # B1: S1 -> B1 -> S2, B2: S3 -> B2 -> S4; S5 is a feed that can be chosen as reference inlet.
 # S2: A at 5 min (alone), B at 9 and C at 10.5 (overlapping). S4: A at 7 and B at 8.5
 # (overlapping), C at 14. Histories: time min, F l/min, concentrations g/l.

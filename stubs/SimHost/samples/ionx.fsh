@@ -1,4 +1,4 @@
-# Sample flowsheet of the host stand-in (format: PLAN.md): an ion-exchange column in H form.
+# Sample flowsheet of the host stand-in (format: README.md): an ion-exchange column in H form.
 # S1 -> X1 -> S2; S3 is a feed that can be chosen as reference inlet. The feed loads Na and K,
 # the resin gives off H, then acid elutes Na (peak at 7 min) and K (peak at 10 min).
 # Histories: time min, F l/min, concentrations eq/l.
