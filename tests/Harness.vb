@@ -95,3 +95,14 @@ Public Module Harness
     End Function
 
 End Module
+
+''' <summary>A test of a report opened in a host window, which is closed after the test.</summary>
+Public MustInherit Class ReportTest
+    Implements IDisposable
+
+    Protected frm As Form
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If frm IsNot Nothing Then frm.Dispose()
+    End Sub
+End Class

@@ -5,13 +5,7 @@ Imports Infragistics.Win.UltraWinChart
 ''' The jobs of the report, each as its user does it, on both controls through the host stand-in.
 ''' </summary>
 Public Class JobTests
-    Implements IDisposable
-
-    Private frm As Form
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If frm IsNot Nothing Then frm.Dispose()
-    End Sub
+    Inherits ReportTest
 
     <Theory, InlineData("ChromRep", "A", 5, "g/l"), InlineData("ChromRepIonX", "Na", 7, "eq/l")>
     Public Sub OpenReport_ListsColumnsDrawsTheCurvesAndFillsTheTable(ByVal sControl As String, ByVal sFirst As String, ByVal dPeak As Double, ByVal sConc As String)

@@ -6,13 +6,7 @@ Imports Infragistics.Win.UltraWinChart
 ''' its user does it: choosing in the lists, typing in the table's cells, choosing Yes or No.
 ''' </summary>
 Public Class TableJobTests
-    Implements IDisposable
-
-    Private frm As Form
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If frm IsNot Nothing Then frm.Dispose()
-    End Sub
+    Inherits ReportTest
 
     ''' <summary>Makes the cell the active one, as a click on it does, and gives the table the focus.</summary>
     Private Function Activate(ByVal sLabel As String, ByVal sComponent As String) As DataGridView

@@ -8,13 +8,7 @@ Imports Infragistics.Win.UltraWinChart
 ''' on both controls through the host stand-in.
 ''' </summary>
 Public Class ToolbarJobTests
-    Implements IDisposable
-
-    Private frm As Form
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If frm IsNot Nothing Then frm.Dispose()
-    End Sub
+    Inherits ReportTest
 
     Private Sub Press(ByVal sButton As String)
         Find(Of ToolStrip)(frm, "tbrMain").Items(sButton).PerformClick()

@@ -769,13 +769,11 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
 
     Public Class DoubleClickCellEventArgs
-        Inherits EventArgs
+        Inherits CellEventArgs
 
         Public Sub New(ByVal cell As UltraGridCell)
-            Me.Cell = cell
+            MyBase.New(cell)
         End Sub
-
-        Public ReadOnly Property Cell() As UltraGridCell
     End Class
 
 End Namespace
