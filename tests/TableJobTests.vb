@@ -105,6 +105,7 @@ Public Class TableJobTests
         Activate("Required purity (%)", sFirst)
         Dim sLog As String = HostLog(Sub() Type("80" & vbCr))
         Assert.Contains("ReportPurity(" & sFirst & ").Value = 80", sLog)
+        Assert.DoesNotContain("ReportPurity(H)", sLog)
         Assert.Equal(80, CDbl(Cell(frm, "Required purity (%)", sFirst)))
         Assert.NotEqual(sStart, Cell(frm, "Pure 1 start (min)", sFirst))
     End Sub
