@@ -91,9 +91,6 @@ Partial Public Class ChromRepIonX
         stbMain_Time.Text = "-"
         stbMain_Conc.Text = "-"
     End Sub
-    Private Sub F1_overall(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
-        General.CallHelp2(ControlContext, sHelpFile, lHelpID, sHelpWin)
-    End Sub
     Private Sub cboMain_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboMain.SelectedIndexChanged
         If bUpdate Then Exit Sub
         ' Chart and grid are hidden while Display rebuilds them and shown again afterwards, even
@@ -324,7 +321,7 @@ Partial Public Class ChromRepIonX
                                 ' All rows are selected so the grid copy takes the whole table.
                                 ' The selection is cleared afterwards.
                                 grdMain.Selected.Rows.AddRange(CType(grdMain.Rows.All, Infragistics.Win.UltraWinGrid.UltraGridRow()))
-                                grdMain.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.CopyWithHeaders)
+                                grdMain.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.Copy)
                                 grdMain.Selected.Rows.Clear()
                             Case 2
                                 General.CopyWindow(fraMain.Handle.ToInt32)

@@ -81,9 +81,11 @@ Public Class ToolbarJobTests
         CopyChoosing(1)
         Assert.True(frm.Enabled)  ' the report is usable again once the dialog is gone
         Dim sLines() As String = Clipboard.GetText().TrimEnd(ControlChars.Cr, ControlChars.Lf).Split(New String() {vbCrLf, vbLf}, StringSplitOptions.None)
-        Assert.Equal(Grid(frm).Rows.All.Length + 1, sLines.Length)
+        ' ChromRep copies a caption line first; ChromRepIonX, whose headers are hidden, the rows alone.
+        Dim iFirst As Integer = If(sControl = "ChromRep", 1, 0)
+        Assert.Equal(Grid(frm).Rows.All.Length + iFirst, sLines.Length)
         Assert.Equal(Components(frm).Count + 1, sLines(0).Split(ControlChars.Tab).Length)
-        Assert.Equal(vbTab & String.Join(vbTab, Components(frm)), sLines(1))
+        Assert.Equal(vbTab & String.Join(vbTab, Components(frm)), sLines(iFirst))
         Assert.Contains(sLines, Function(s) s.StartsWith("Required purity (%)" & vbTab & "95.0000"))
         CopyChoosing(0)
         Assert.True(Clipboard.ContainsImage())
@@ -177,8 +179,9 @@ Public Class ToolbarJobTests
     Public Sub HelpAndF1_AskTheHostForTopic630(ByVal sControl As String)
         frm = Open(sControl, Sample(sControl))
         Assert.Contains("ShowContextHelp Chmref 630", HostLog(Sub() Press("Help")))
+        ' F1 help is ChromRep's alone; ChromRepIonX asks the host for nothing.
         Dim sLog As String = HostLog(Sub() Raise(frm, "OnKeyDown", New KeyEventArgs(Keys.F1)))
-        Assert.Matches("ShowContextHelp (?i:chmref) 630", sLog)
+        If sControl = "ChromRep" Then Assert.Contains("ShowContextHelp chmref 630", sLog) Else Assert.DoesNotContain("ShowContextHelp", sLog)
     End Sub
 
     <Theory, InlineData("ChromRep", "ConcUnits"), InlineData("ChromRepIonX", "EqConcUnits")>
