@@ -233,8 +233,8 @@ Namespace Infragistics.Win.UltraWinGrid
         End Function
 
         ''' <summary>
-        ''' A value set from code: stored and announced at once, so that a handler can tell its
-        ''' own changes apart by a flag set around the assignment.
+        ''' A value set from code or chosen from a cell's list: stored and announced at once, so
+        ''' that a handler can tell its own changes apart by a flag set around the assignment.
         ''' </summary>
         Friend Sub SetCellValue(ByVal cell As UltraGridCell, ByVal value As Object)
             SetViewValue(cell, value)
@@ -414,8 +414,7 @@ Namespace Infragistics.Win.UltraWinGrid
             mList.Visible = False
             View.Focus()
             If commit AndAlso Not cell.Row.Detached AndAlso mList.Text <> cell.Text Then
-                SetViewValue(cell, mList.Text)
-                RaiseEvent AfterCellUpdate(Me, New CellEventArgs(cell))
+                SetCellValue(cell, mList.Text)
             End If
             Return True
         End Function
