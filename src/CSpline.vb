@@ -54,9 +54,9 @@ Friend Class CSpline
 
             Next i
 
-        End If
+            CubicSpline = True
 
-        CubicSpline = True
+        End If
 
     End Function
 
@@ -116,10 +116,10 @@ Friend Class CSpline
             qn = 0.5
             un = (3.0 / (X(n) - X(n - 1))) * (Ybn - (y(n) - y(n - 1)) / (X(n) - X(n - 1)))
         End If
-        ' The last point is solved first, and the loop below substitutes back down to point 2.
+        ' The last point is solved first, and the loop below substitutes back down to point 1.
         Y2(n) = (un - qn * u(n - 1)) / (qn * Y2(n - 1) + 1.0#)
 
-        For i = n - 1 To 2 Step -1
+        For i = n - 1 To 1 Step -1
             Y2(i) = Y2(i) * Y2(i + 1) + u(i)
         Next i
 

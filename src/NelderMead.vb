@@ -162,6 +162,7 @@ SKIP5:
                     Insert(MSP1, j, X, F, n)
                     MSG = 3
                     LOCCHK = True
+                    Exit For
 SKIP3:
                 Next KK
                 If LOCCHK Then GoTo CHKTERM
@@ -183,7 +184,7 @@ SKIP3:
                 If F(FC) >= F(1) Then GoTo SKIP6
                 '      CONTRACTED POINT IS BETTER. INTRODUCE THE SAME
                 '      INTO THE ORDER AND CONTINUE
-                For KK = 2 To M
+                For KK = 2 To M + 1
                     j = M + 2 - KK
                     If F(FC) <= F(j) Then Exit For
                 Next KK
@@ -294,8 +295,9 @@ InsertEnd:
             For j = KK To KU
                 If F(KM) > F(j) Then GoTo L80
                 KM = j
+L80:
             Next j
-L80:        LM = KK - 1
+            LM = KK - 1
 
             For j = 1 To n
                 X1(j) = X(LM, j)

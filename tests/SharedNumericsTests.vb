@@ -66,6 +66,9 @@ Public Class SharedNumericsTests
         Assert.Equal(Math.Sin(1.0), points(1, 2), 0.000000000001)
         Assert.Equal(Math.Sin(1.55), points(2, 2), 0.00001)
         Assert.Equal(Math.Sin(2.71828), points(3, 2), 0.00001)
+        ' One known point gives no spline, and no values are claimed.
+        Dim one(1, 2) As Double
+        Assert.False(CubicSpline(one, points))
     End Sub
 
     <Fact>
@@ -147,6 +150,20 @@ Public Class SharedNumericsTests
             Next
             Assert.True(dWidth(1) > dWidth(2) + 0.01)
         Next
+
+        ' Three variables: the minimum of (x1 - 1)^2 + 2 (x2 - 2)^2 + 3 (x3 - 3)^2 from (9, 8, 7).
+        Dim oBowl As New NelderMead With {.UserFunc = New Bowl, .H = 0.1, .iters = 500, .errTol = 0.000001}
+        Dim X3() As Double = {0, 9, 8, 7}
+        Assert.True(oBowl.Evaluate(X3, 3))
+        For i As Integer = 1 To 3
+            Assert.Equal(i, X3(i), 0.0001)
+        Next
     End Sub
+
+    Private Class Bowl
+        Public Sub Evaluate(ByRef X() As Double, ByRef F As Double)
+            F = (X(1) - 1) ^ 2 + 2 * (X(2) - 2) ^ 2 + 3 * (X(3) - 3) ^ 2
+        End Sub
+    End Class
 
 End Class
