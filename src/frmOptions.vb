@@ -333,8 +333,10 @@ Friend Class frmOptions
 	End Sub
 	
 	Private Sub cboDisp3_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDisp3.SelectedIndexChanged
-		' This handler does not read bUpdate. It flags a change only when the text differs from
-		' the stored unit, so picking the same unit again leaves bDirty as it was.
+		' A unit set from code arrives with bUpdate raised and is no change. A pick flags a change
+		' only when the text differs from the stored unit, so picking the same unit again leaves
+		' bDirty as it was.
+		If bUpdate Then Exit Sub
 		If m_sConcUnits <> cboDisp3.Text Then
 			m_sConcUnits = cboDisp3.Text
 			lblCalc1b.Text = ""
@@ -343,6 +345,7 @@ Friend Class frmOptions
 	End Sub
 	
 	Private Sub cboDisp4_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDisp4.SelectedIndexChanged
+		If bUpdate Then Exit Sub
 		If m_sMassUnits <> cboDisp4.Text Then
 			m_sMassUnits = cboDisp4.Text
 			bDirty = True
@@ -350,6 +353,7 @@ Friend Class frmOptions
 	End Sub
 	
 	Private Sub cboDisp5_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDisp5.SelectedIndexChanged
+		If bUpdate Then Exit Sub
 		If m_sVolUnits <> cboDisp5.Text Then
 			m_sVolUnits = cboDisp5.Text
 			bDirty = True
@@ -357,6 +361,7 @@ Friend Class frmOptions
 	End Sub
 	
 	Private Sub cboDisp6_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDisp6.SelectedIndexChanged
+		If bUpdate Then Exit Sub
 		If m_sFlowUnits <> cboDisp6.Text Then
 			m_sFlowUnits = cboDisp6.Text
 			bDirty = True

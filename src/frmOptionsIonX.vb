@@ -178,8 +178,7 @@ Friend Class frmOptionsIonX
 
 	'------------------------------------------------------------------------------------
 	Public Sub SetConcUnits(ByVal sNewValue As String, ByVal oVariable As Object)
-		' The combo handlers do not read bUpdate. They rely on comparing the combo text with the
-		' stored unit.
+		' bUpdate keeps the combo handler from taking the loaded unit for a user change.
 		bUpdate = True
 		General.LoadValidUOMs(cboDisp3, oVariable)
 		cboDisp3.Text = sNewValue
@@ -364,6 +363,7 @@ Friend Class frmOptionsIonX
 
 	'------------------------------------------------------------------------------------
 	Private Sub cboDisp3_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDisp3.SelectedIndexChanged
+		If bUpdate Then Exit Sub
 		' Option Compare Text makes this comparison ignore case. A unit that differs only in case
 		' neither updates the member nor sets bDirty.
 		If m_sConcUnits <> cboDisp3.Text Then
@@ -377,6 +377,7 @@ Friend Class frmOptionsIonX
 
 	'------------------------------------------------------------------------------------
 	Private Sub cboDisp4_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDisp4.SelectedIndexChanged
+		If bUpdate Then Exit Sub
 		If m_sEqUnits <> cboDisp4.Text Then
 			m_sEqUnits = cboDisp4.Text
 			bDirty = True
@@ -385,6 +386,7 @@ Friend Class frmOptionsIonX
 
 	'------------------------------------------------------------------------------------
 	Private Sub cboDisp5_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDisp5.SelectedIndexChanged
+		If bUpdate Then Exit Sub
 		If m_sVolUnits <> cboDisp5.Text Then
 			m_sVolUnits = cboDisp5.Text
 			bDirty = True
@@ -393,6 +395,7 @@ Friend Class frmOptionsIonX
 
 	'------------------------------------------------------------------------------------
 	Private Sub cboDisp6_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDisp6.SelectedIndexChanged
+		If bUpdate Then Exit Sub
 		If m_sFlowUnits <> cboDisp6.Text Then
 			m_sFlowUnits = cboDisp6.Text
 			bDirty = True

@@ -114,6 +114,8 @@ Public Class ToolbarJobTests
         frm = Open(sControl, Sample(sControl))
         Dim sBase As String = Find(Of UltraChart)(frm, "chtMain").TitleLeft.Text
         Dim dPeak As Double = CDbl(Cell(frm, "Peak 1 concentration (" & sBase.Split("("c)(1).TrimEnd(")"c) & ")", sFirst))
+        ' OK with nothing changed keeps the report: the units loaded into the dialog are no change.
+        Assert.DoesNotContain("Data capture", HostLog(Sub() InOptions(Sub(d) d.Refresh())))
         Dim sShown As String = Nothing
         InOptions(Sub(d)
                       sShown = Find(Of TextBox)(d, "txtCalc3").Text & " " & Find(Of ComboBox)(d, "cboDisp3").Text
