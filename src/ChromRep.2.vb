@@ -153,6 +153,7 @@ Partial Public Class ChromRep
         Else
             dPerturb = 0.001      'default 
         End If
+        key.Close()
     End Sub
 
     ' this is executed at showing user control
@@ -183,6 +184,7 @@ Partial Public Class ChromRep
             key.SetValue("ViewRatio", CStr(dViewRatio))
             key.SetValue("IntPure", CStr(bIntegralPurity))
             key.SetValue("Perturb", CStr(dPerturb))
+            key.Close()
         End If
         ' Simulator references are released after the preferences are written.
         oStrmIn = Nothing

@@ -142,7 +142,7 @@ Partial Public Class ChromRep
                                 End If
                                 darrPurity(k, 2, darrPurity(k, 1, 0)) = dEnd
                             End If
-                            If j = lNumPoints - 1 And bIsStart = True Then
+                            If j = lNumPoints - 1 And bIsStart = True And bIsEnd = False Then
                                 bIsEnd = True
                                 dEnd = darrData(lNumPoints, 0, 2)
                                 darrPurity(k, 2, darrPurity(k, 1, 0)) = dEnd
@@ -561,6 +561,7 @@ Partial Public Class ChromRep
 ErrorHandler:
         Call DisplayError("BuildReport")
         grdMain.Visible = True
+        bInitialised = False
     End Function
 #End Region
 #End Region

@@ -392,6 +392,7 @@ Partial Public Class ChromRep
                                 Call CopyWindow(fraMain.Handle.ToInt32)
                         End Select
                     End If
+                    .Dispose()
                 End With
                 Cursor = Cursors.Default
 
@@ -439,6 +440,7 @@ Partial Public Class ChromRep
                             sColumnIndex = "" 'Force code to redisplay data using new settings
                             Call Display()
                         End If
+                        .Dispose()
                     End With
                 Else
                     MsgBox("No plot has been generated!" & vbCrLf & "Please generate before changing" & vbCrLf & "the numerical and display options", MsgBoxStyle.Exclamation, "Options")

@@ -31,6 +31,7 @@ Partial Public Class ChromRep
         regKey = Registry.CurrentUser.OpenSubKey("Software\BelneLia\AMSystem\" + sVersion1 + "." + sVersion2 + "\Settings\Preferences", False)
         If (regKey IsNot Nothing) Then
             lSigFigs = regKey.GetValue("SigFig")
+            regKey.Close()
         Else
             ' This sentinel falls below 1, so a missing key ends up at the default of 6 figures,
             ' as does a stored value below 1.

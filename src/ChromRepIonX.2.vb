@@ -115,6 +115,7 @@ Partial Public Class ChromRepIonX
 		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" Then bIntegralPurity = CBool(IIf(LCase(lpDisp) = "true", True, False)) Else bIntegralPurity = False	'get integral purity calc
 		lpDisp = CStr(Key.GetValue("Perturb"))
 		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" And IsNumeric(lpDisp) Then dPerturb = CDbl(lpDisp) Else dPerturb = 0.001	'solver perturbation or use default
+		Key.Close()
 
 	End Sub
 
@@ -163,6 +164,7 @@ Partial Public Class ChromRepIonX
 			Key.SetValue("ViewRatio", CStr(dViewRatio))	'remember view ratio
 			Key.SetValue("IntPure", CStr(bIntegralPurity))	'remember integral or instantaneous Purity
 			Key.SetValue("Perturb", CStr(dPerturb))		'remember solver Jacobian perturbation
+			Key.Close()
 		End If
 
 		'Release object memory

@@ -402,7 +402,7 @@ Partial Public Class ChromRepIonX
 
                             ' A portion still open at the last interval is closed at the last data
                             ' time.
-                            If j = lNumPoints - 1 And CrossedStart = True Then
+                            If j = lNumPoints - 1 And CrossedStart = True And CrossedEnd = False Then
 
                                 'We have not met the required purity before the end of the data
                                 'and the peak is cut off before the end.
@@ -1130,6 +1130,7 @@ Partial Public Class ChromRepIonX
             DisplayError("BuildReport")
             ' The grid was hidden before filling, so it is shown again after a failure.
             grdMain.Visible = True
+            bInitialised = False
         End Try
 
     End Function

@@ -136,6 +136,7 @@ Partial Public Class ChromRepIonX
         oReg = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\AspenTech\AMSystem\" & sVerMajor & "." & sVerMinor & "\Settings\Preferences", False)
         If oReg IsNot Nothing Then
             lSigFigs = oReg.GetValue("SigFig")
+            oReg.Close()
         Else
             lSigFigs = -999999
         End If
@@ -327,6 +328,7 @@ Partial Public Class ChromRepIonX
                                 General.CopyWindow(fraMain.Handle.ToInt32)
                         End Select
                     End If
+                    .Dispose()
                 End With
                 frm = Nothing
                 Cursor = Cursors.Default
@@ -370,6 +372,7 @@ Partial Public Class ChromRepIonX
                             sColumnIndex = 0
                             Display()
                         End If
+                        .Dispose()
                     End With
                     fro = Nothing
                 Else
