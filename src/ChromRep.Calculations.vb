@@ -543,11 +543,11 @@ Partial Public Class ChromRep
 
         grdMain.Visible = False
         bInitialised = True
-        Dim nColumnsCount As Integer = Nothing
-        Dim nRowCount As Integer = Nothing
-        nColumnsCount = (3 + (lMaxNumPurity * 4) + 2 + (lMaxNumPeak * 2) + (lMaxNumArea * 2) + (lMaxNumArea * 3) + 3 + 4)
-        nRowCount = (1 + lNumComps)
-        grdMain.DataSource = GetUnderlyingDatatable(nColumnsCount, nRowCount)
+        Dim nColumnsCount As Integer
+        Dim nRowCount As Integer
+        nRowCount = (3 + (lMaxNumPurity * 4) + 2 + (lMaxNumPeak * 2) + (lMaxNumArea * 2) + (lMaxNumArea * 3) + 3 + 4)
+        nColumnsCount = (1 + lNumComps)
+        grdMain.DataSource = GetUnderlyingDatatable(nRowCount, nColumnsCount)
         PresetGrid(1, 1)
         PopulateFirstColumn()
         PopulateOtherColumn()
