@@ -246,44 +246,44 @@ Partial Public Class ChromRep
     ''' writing, so after a reset the first ForNextRow call writes row 1. Row 0 is written with this
     ''' method.
     ''' </summary>
-    Private Sub DecorateCurrentCells(ByVal strText As String, ByVal bBackColor As Boolean, ByVal postion As Win.HAlign)
+    Private Sub DecorateCurrentCells(ByVal strText As String, ByVal bBackColor As Boolean, ByVal position As Win.HAlign)
 
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, position)
 
     End Sub
 
-    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal postion As Win.HAlign)
+    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal position As Win.HAlign)
 
         IncreaseRowIndex()
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, position)
 
     End Sub
 
-    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal bBackColor As Boolean, ByVal postion As Win.HAlign)
+    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal bBackColor As Boolean, ByVal position As Win.HAlign)
 
         IncreaseRowIndex()
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, position)
 
     End Sub
 
-    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal bBackColor As Boolean, ByVal bEditable As Boolean, ByVal postion As Win.HAlign)
+    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal bBackColor As Boolean, ByVal bReadOnly As Boolean, ByVal position As Win.HAlign)
 
         IncreaseRowIndex()
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, bEditable, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, bReadOnly, position)
 
     End Sub
 
-    Private Sub DecorateCellsForNextColumn(ByVal strText As String, ByVal postion As Win.HAlign)
+    Private Sub DecorateCellsForNextColumn(ByVal strText As String, ByVal position As Win.HAlign)
 
         IncreaseColumnIndex()
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, position)
 
     End Sub
 
-    Private Sub DecorateCellsForNextColumn(ByVal strText As String, ByVal bBackColor As Boolean, ByVal postion As Win.HAlign)
+    Private Sub DecorateCellsForNextColumn(ByVal strText As String, ByVal bBackColor As Boolean, ByVal position As Win.HAlign)
 
         IncreaseColumnIndex()
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, position)
 
     End Sub
 
@@ -311,14 +311,14 @@ Partial Public Class ChromRep
 
     End Sub
 
-    Private Sub DecorateCells(ByVal cell As Win.UltraWinGrid.UltraGridCell, ByVal value As String, ByVal postion As Win.HAlign)
+    Private Sub DecorateCells(ByVal cell As Win.UltraWinGrid.UltraGridCell, ByVal value As String, ByVal position As Win.HAlign)
 
         cell.Value = value
-        cell.Appearance.TextHAlign = postion
+        cell.Appearance.TextHAlign = position
 
     End Sub
 
-    Private Sub DecorateCells(ByVal cell As Win.UltraWinGrid.UltraGridCell, ByVal value As String, ByVal bBackColor As Boolean, ByVal postion As Win.HAlign)
+    Private Sub DecorateCells(ByVal cell As Win.UltraWinGrid.UltraGridCell, ByVal value As String, ByVal bBackColor As Boolean, ByVal position As Win.HAlign)
 
         If bBackColor Then
             cell.Appearance.ForeColor = System.Drawing.SystemColors.ControlText
@@ -327,23 +327,23 @@ Partial Public Class ChromRep
             cell.Activation = Win.UltraWinGrid.Activation.Disabled
         End If
 
-        DecorateCells(cell, value, postion)
+        DecorateCells(cell, value, position)
 
     End Sub
 
-    Private Sub DecorateCells(ByVal cell As Win.UltraWinGrid.UltraGridCell, ByVal value As String, ByVal bBackColor As Boolean, ByVal bEditable As Boolean, ByVal postion As Win.HAlign)
+    Private Sub DecorateCells(ByVal cell As Win.UltraWinGrid.UltraGridCell, ByVal value As String, ByVal bBackColor As Boolean, ByVal bReadOnly As Boolean, ByVal position As Win.HAlign)
 
         If bBackColor Then
             cell.Appearance.ForeColor = System.Drawing.SystemColors.ControlText
             cell.Appearance.BackColor = System.Drawing.SystemColors.Control
         End If
 
-        If bEditable Then
-            ' When bEditable is True the cell becomes read-only but can still be activated.
+        If bReadOnly Then
+            ' A read-only cell can still be activated.
             cell.Activation = Win.UltraWinGrid.Activation.NoEdit
         End If
 
-        DecorateCells(cell, value, postion)
+        DecorateCells(cell, value, position)
 
     End Sub
 

@@ -62,36 +62,36 @@ Partial Public Class ChromRepIonX
     End Sub
 
 
-    Private Sub DecorateCurrentCells(ByVal strText As String, ByVal bBackColor As Boolean, ByVal postion As HAlign)
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, postion)
+    Private Sub DecorateCurrentCells(ByVal strText As String, ByVal bBackColor As Boolean, ByVal position As HAlign)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, position)
     End Sub
 
-    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal postion As HAlign)
+    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal position As HAlign)
         ' The cursor moves before the write, so after ResetRowIndex the first write here lands in
         ' row 1. Row 0 is written with DecorateCurrentCells.
         IncreaseRowIndex()
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, position)
     End Sub
 
-    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal bBackColor As Boolean, ByVal postion As HAlign)
+    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal bBackColor As Boolean, ByVal position As HAlign)
         IncreaseRowIndex()
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, position)
     End Sub
 
-    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal bBackColor As Boolean, ByVal bEditable As Boolean, ByVal postion As HAlign)
+    Private Sub DecorateCellsForNextRow(ByVal strText As String, ByVal bBackColor As Boolean, ByVal bReadOnly As Boolean, ByVal position As HAlign)
         IncreaseRowIndex()
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, bEditable, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, bReadOnly, position)
     End Sub
 
 
-    Private Sub DecorateCellsForNextColumn(ByVal strText As String, ByVal postion As HAlign)
+    Private Sub DecorateCellsForNextColumn(ByVal strText As String, ByVal position As HAlign)
         IncreaseColumnIndex()
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, position)
     End Sub
 
-    Private Sub DecorateCellsForNextColumn(ByVal strText As String, ByVal bBackColor As Boolean, ByVal postion As HAlign)
+    Private Sub DecorateCellsForNextColumn(ByVal strText As String, ByVal bBackColor As Boolean, ByVal position As HAlign)
         IncreaseColumnIndex()
-        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, postion)
+        DecorateCells(grdMain.Rows(iRow).Cells(iCol), strText, bBackColor, position)
     End Sub
 
 
@@ -112,11 +112,11 @@ Partial Public Class ChromRepIonX
     End Sub
 
 
-    Private Sub DecorateCells(ByVal cell As UltraWinGrid.UltraGridCell, ByVal value As String, ByVal postion As HAlign)
+    Private Sub DecorateCells(ByVal cell As UltraWinGrid.UltraGridCell, ByVal value As String, ByVal position As HAlign)
         With cell
 
             .Value = value
-            .Appearance.TextHAlign = postion
+            .Appearance.TextHAlign = position
 
         End With
     End Sub
@@ -124,7 +124,7 @@ Partial Public Class ChromRepIonX
     ''' <summary>
     ''' A coloured cell is also disabled here, so it cannot be selected or edited.
     ''' </summary>
-    Private Sub DecorateCells(ByVal cell As UltraWinGrid.UltraGridCell, ByVal value As String, ByVal bBackColor As Boolean, ByVal postion As HAlign)
+    Private Sub DecorateCells(ByVal cell As UltraWinGrid.UltraGridCell, ByVal value As String, ByVal bBackColor As Boolean, ByVal position As HAlign)
 
         If bBackColor Then
             cell.Appearance.ForeColor = SystemColors.ControlText
@@ -132,26 +132,26 @@ Partial Public Class ChromRepIonX
             cell.Activation = UltraWinGrid.Activation.Disabled
         End If
 
-        DecorateCells(cell, value, postion)
+        DecorateCells(cell, value, position)
 
     End Sub
 
     ''' <summary>
-    ''' Unlike the four-argument overload, colouring does not disable the cell. A True bEditable
+    ''' Unlike the four-argument overload, colouring does not disable the cell. A True bReadOnly
     ''' sets NoEdit instead.
     ''' </summary>
-    Private Sub DecorateCells(ByVal cell As UltraWinGrid.UltraGridCell, ByVal value As String, ByVal bBackColor As Boolean, ByVal bEditable As Boolean, ByVal postion As HAlign)
+    Private Sub DecorateCells(ByVal cell As UltraWinGrid.UltraGridCell, ByVal value As String, ByVal bBackColor As Boolean, ByVal bReadOnly As Boolean, ByVal position As HAlign)
 
         If bBackColor Then
             cell.Appearance.ForeColor = SystemColors.ControlText
             cell.Appearance.BackColor = SystemColors.Control
         End If
 
-        If bEditable Then
+        If bReadOnly Then
             cell.Activation = UltraWinGrid.Activation.NoEdit
         End If
 
-        DecorateCells(cell, value, postion)
+        DecorateCells(cell, value, position)
 
     End Sub
 
