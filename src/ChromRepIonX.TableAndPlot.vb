@@ -749,24 +749,24 @@ Partial Public Class ChromRepIonX
         axisY.ScrollScale.Visible = True
 
         ' Two more unlabelled axes with extent 15 are added to the same area.
-        Dim axisX2 As New AxisItem
-        axisX2.OrientationType = Infragistics.UltraChart.Shared.Styles.AxisNumber.Y2_Axis
-        axisX2.Extent = 15
-        axisX2.Margin.Far.Value = 100.0
-        axisX2.Visible = True
-        axisX2.Labels.Visible = False
-
         Dim axisY2 As New AxisItem
-        axisY2.OrientationType = Infragistics.UltraChart.Shared.Styles.AxisNumber.X2_Axis
+        axisY2.OrientationType = Infragistics.UltraChart.Shared.Styles.AxisNumber.Y2_Axis
         axisY2.Extent = 15
         axisY2.Margin.Far.Value = 100.0
         axisY2.Visible = True
         axisY2.Labels.Visible = False
 
+        Dim axisX2 As New AxisItem
+        axisX2.OrientationType = Infragistics.UltraChart.Shared.Styles.AxisNumber.X2_Axis
+        axisX2.Extent = 15
+        axisX2.Margin.Far.Value = 100.0
+        axisX2.Visible = True
+        axisX2.Labels.Visible = False
+
         AArea.Axes.Add(axisX)
         AArea.Axes.Add(axisY)
-        AArea.Axes.Add(axisX2)
         AArea.Axes.Add(axisY2)
+        AArea.Axes.Add(axisX2)
     End Sub
 
     Private Function GetColor(ByVal iline As Integer) As Color
