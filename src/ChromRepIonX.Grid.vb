@@ -157,12 +157,11 @@ Partial Public Class ChromRepIonX
 
     Private Sub ResizeGrid()
         With grdMain.DisplayLayout.Bands(0)
-            ' This local is a column and hides the iCol cursor field.
-            Dim iCol As UltraWinGrid.UltraGridColumn
-            For Each iCol In .Columns
+            Dim col As UltraWinGrid.UltraGridColumn
+            For Each col In .Columns
                 ' Width is measured over visible rows only, so call this after the cells are
                 ' filled.
-                iCol.Width = iCol.CalculateAutoResizeWidth(UltraWinGrid.PerformAutoSizeType.VisibleRows, False)
+                col.Width = col.CalculateAutoResizeWidth(UltraWinGrid.PerformAutoSizeType.VisibleRows, False)
             Next
         End With
     End Sub
