@@ -29,14 +29,14 @@ Friend Class frmOptions
 	Private m_sConcUnits As String
 	Private m_sMassUnits As String
 	Private m_sFlowUnits As String
-	Private m_iIntPure As Boolean
+	Private m_bIntPure As Boolean
 	
 	
 	Private Sub chkCalc5_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkCalc5.CheckStateChanged
 		' Setters raise this event when they change the box from code; bUpdate stops that from
 		' counting as a user edit.
 		If bUpdate = True Then Exit Sub
-		m_iIntPure = chkCalc5.CheckState = System.Windows.Forms.CheckState.Checked
+		m_bIntPure = chkCalc5.CheckState = System.Windows.Forms.CheckState.Checked
 		bDirty = True
 	End Sub
 	
@@ -126,7 +126,7 @@ Friend Class frmOptions
     End Sub
 
     Public Function GetIntPure() As Boolean
-        GetIntPure = m_iIntPure
+        GetIntPure = m_bIntPure
     End Function
 
 	Public Sub SetIntPure(ByVal bNewValue As Boolean)
@@ -134,7 +134,7 @@ Friend Class frmOptions
 		' would otherwise set bDirty.
 		bUpdate = True
 		chkCalc5.CheckState = VB.IIf(bNewValue, System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked)
-		m_iIntPure = bNewValue
+		m_bIntPure = bNewValue
 		bUpdate = False
 	End Sub
 	

@@ -22,14 +22,14 @@ Friend Class frmOptionsIonX
 	Dim m_sConcUnits As String
 	Dim m_sEqUnits As String
 	Dim m_sFlowUnits As String
-	Dim m_iIntPure As Boolean
+	Dim m_bIntPure As Boolean
 
 	'------------------------------------------------------------------------------------
 	Private Sub chkCalc5_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkCalc5.CheckStateChanged
 		' Programmatic changes made by SetIntPure arrive with bUpdate raised and must not set
 		' bDirty.
 		If bUpdate Then Exit Sub
-		m_iIntPure = CBool(chkCalc5.CheckState = System.Windows.Forms.CheckState.Checked)
+		m_bIntPure = CBool(chkCalc5.CheckState = System.Windows.Forms.CheckState.Checked)
 		bDirty = True
 	End Sub
 
@@ -135,7 +135,7 @@ Friend Class frmOptionsIonX
 
 	'------------------------------------------------------------------------------------
 	Public Function GetIntPure() As Boolean
-		GetIntPure = m_iIntPure
+		GetIntPure = m_bIntPure
 	End Function
 
 	'------------------------------------------------------------------------------------
@@ -145,7 +145,7 @@ Friend Class frmOptionsIonX
 		bUpdate = True
 		' IIf returns Object, so the result is converted back before being given to CheckState.
 		chkCalc5.CheckState = CInt(IIf(bNewValue, System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked))
-		m_iIntPure = bNewValue
+		m_bIntPure = bNewValue
 		bUpdate = False
 	End Sub
 
