@@ -81,40 +81,40 @@ Partial Public Class ChromRepIonX
 		sStreamIndex = ""		'non-existent feed
 
 		Dim Key As RegistryKey
-		Dim lpDisp As String
+		Dim keyValue As String
 		Key = Registry.CurrentUser.OpenSubKey(sRegKey, False)
-		lpDisp = CStr(Key.GetValue("DispOrder"))
+		keyValue = CStr(Key.GetValue("DispOrder"))
 		' A stored value is used only when it is neither marker string, is not empty and, for
 		' numeric settings, passes IsNumeric. Otherwise the hard-coded default applies, so here
 		' DispOrder falls back to 3 (absolute time).
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" And IsNumeric(lpDisp) Then lDispOrder = CInt(lpDisp) Else lDispOrder = 3	'get desired column display order; absolute time (of day) by default
-		lpDisp = CStr(Key.GetValue("TimeUnits"))
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" Then sTimeUnits = lpDisp Else sTimeUnits = "min"	'get desired time units
-		lpDisp = CStr(Key.GetValue("EqConcUnits"))
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" Then sConcUnits = lpDisp Else sConcUnits = "eq/l"	'get desired display concentration units
-		lpDisp = CStr(Key.GetValue("EqUnits"))
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" Then sEqUnits = lpDisp Else sEqUnits = "eq"	'get desired display moles equivalent units
-		lpDisp = CStr(Key.GetValue("VolumeUnits"))
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" Then sVolUnits = lpDisp Else sVolUnits = "l"	'get desired display volume units
-		lpDisp = CStr(Key.GetValue("FlowUnits"))
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" Then sFlowUnits = lpDisp Else sFlowUnits = "l/min"	'get desired display volumetric flow units
-		lpDisp = CStr(Key.GetValue("ZeroConc"))
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" And IsNumeric(lpDisp) Then dZeroConc = CDbl(lpDisp) Else dZeroConc = 0.0001	'get zero concentration boundary or use default
-		lpDisp = CStr(Key.GetValue("SolTol"))
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" And IsNumeric(lpDisp) Then dSolTol = CDbl(lpDisp) Else dSolTol = 0.00001	'solver tolerance or use default
-		lpDisp = CStr(Key.GetValue("MaxIter"))
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" And IsNumeric(lpDisp) Then lMaxIter = CInt(lpDisp) Else lMaxIter = 100	'solver max iterations or use default
-		lpDisp = CStr(Key.GetValue("SimpsonStrips"))
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" And IsNumeric(lpDisp) Then lNumIntStrips = CInt(lpDisp) Else lNumIntStrips = 100	'solver number of integration strips for Simpson's rule or use default
-		lpDisp = CStr(Key.GetValue("ViewRatio"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" And IsNumeric(keyValue) Then lDispOrder = CInt(keyValue) Else lDispOrder = 3	'get desired column display order; absolute time (of day) by default
+		keyValue = CStr(Key.GetValue("TimeUnits"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" Then sTimeUnits = keyValue Else sTimeUnits = "min"	'get desired time units
+		keyValue = CStr(Key.GetValue("EqConcUnits"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" Then sConcUnits = keyValue Else sConcUnits = "eq/l"	'get desired display concentration units
+		keyValue = CStr(Key.GetValue("EqUnits"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" Then sEqUnits = keyValue Else sEqUnits = "eq"	'get desired display moles equivalent units
+		keyValue = CStr(Key.GetValue("VolumeUnits"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" Then sVolUnits = keyValue Else sVolUnits = "l"	'get desired display volume units
+		keyValue = CStr(Key.GetValue("FlowUnits"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" Then sFlowUnits = keyValue Else sFlowUnits = "l/min"	'get desired display volumetric flow units
+		keyValue = CStr(Key.GetValue("ZeroConc"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" And IsNumeric(keyValue) Then dZeroConc = CDbl(keyValue) Else dZeroConc = 0.0001	'get zero concentration boundary or use default
+		keyValue = CStr(Key.GetValue("SolTol"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" And IsNumeric(keyValue) Then dSolTol = CDbl(keyValue) Else dSolTol = 0.00001	'solver tolerance or use default
+		keyValue = CStr(Key.GetValue("MaxIter"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" And IsNumeric(keyValue) Then lMaxIter = CInt(keyValue) Else lMaxIter = 100	'solver max iterations or use default
+		keyValue = CStr(Key.GetValue("SimpsonStrips"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" And IsNumeric(keyValue) Then lNumIntStrips = CInt(keyValue) Else lNumIntStrips = 100	'solver number of integration strips for Simpson's rule or use default
+		keyValue = CStr(Key.GetValue("ViewRatio"))
 		' -1 marks that no view ratio was saved; it is not a usable ratio.
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" And IsNumeric(lpDisp) Then dViewRatio = CDbl(lpDisp) Else dViewRatio = -1	'get view ratio using -1 as an invalid default
-		lpDisp = CStr(Key.GetValue("IntPure"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" And IsNumeric(keyValue) Then dViewRatio = CDbl(keyValue) Else dViewRatio = -1	'get view ratio using -1 as an invalid default
+		keyValue = CStr(Key.GetValue("IntPure"))
 		' Only the text "true", in any case, gives True. Values such as "1" or "yes" give False.
 		' Terminate writes CStr(True) as "True", which reads back correctly.
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" Then bIntegralPurity = CBool(IIf(LCase(lpDisp) = "true", True, False)) Else bIntegralPurity = False	'get integral purity calc
-		lpDisp = CStr(Key.GetValue("Perturb"))
-		If lpDisp <> sNoKey And lpDisp <> sErrorKey And lpDisp <> "" And IsNumeric(lpDisp) Then dPerturb = CDbl(lpDisp) Else dPerturb = 0.001	'solver perturbation or use default
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" Then bIntegralPurity = CBool(IIf(LCase(keyValue) = "true", True, False)) Else bIntegralPurity = False	'get integral purity calc
+		keyValue = CStr(Key.GetValue("Perturb"))
+		If keyValue <> sNoKey And keyValue <> sErrorKey And keyValue <> "" And IsNumeric(keyValue) Then dPerturb = CDbl(keyValue) Else dPerturb = 0.001	'solver perturbation or use default
 		Key.Close()
 
 	End Sub
