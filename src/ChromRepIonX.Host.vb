@@ -204,7 +204,7 @@ Partial Public Class ChromRepIonX
 	Private Sub StartUp()
 
 		Dim oBlock As Object					'flowsheet Blocks object
-		Dim oStreams As Object					'flowsheet Streams object
+		Dim oStream As Object					'flowsheet stream object
 		Dim asColumns, asStreams As Object		'allowable columns and streams
 		Dim I, max As Integer					'counters
 		Dim bFound As Boolean					'Found target column?
@@ -230,14 +230,14 @@ Partial Public Class ChromRepIonX
 
 			asStreams = Split(sValidStreams, "|")		'string array of what makes a feed
 			cboStream.Items.Clear()						'remove all previous
-			For Each oStreams In oFlow.Streams			'all flowsheet streams
+			For Each oStream In oFlow.Streams			'all flowsheet streams
 				For I = LBound(asStreams) To UBound(asStreams)
-					If oStreams.TypeName Like asStreams(I) Then
-						cboStream.Items.Add(oStreams.GetPath())
+					If oStream.TypeName Like asStreams(I) Then
+						cboStream.Items.Add(oStream.GetPath())
 						Exit For
 					End If
 				Next I
-			Next oStreams
+			Next oStream
 			lNumStreams = cboStream.Items.Count
 			' With no matching columns, Display is never called. The chart and grid are hidden and
 			' only the error label shows.
