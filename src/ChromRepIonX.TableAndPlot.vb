@@ -390,7 +390,7 @@ Partial Public Class ChromRepIonX
         Dim lColIndex As Integer
         Dim lRowIndex As Integer
         Dim lCol As Integer
-        Dim lObj As Object
+        Dim oComponent As Object
 
         ' Must not be in purity edit mode
         ' and not for purity header
@@ -426,12 +426,12 @@ Partial Public Class ChromRepIonX
             ' The counter is advanced only for components that are not the counter ion. The k-th
             ' array entry therefore pairs with the k-th non-counter-ion component, and reordering
             ' this loop would misassign purities.
-            For Each lObj In oFlow.ComponentList.Components
+            For Each oComponent In oFlow.ComponentList.Components
 
                 ' Must not update CPM purity for counter ion
-                If Not lObj Like sCounterIon Then
+                If Not oComponent Like sCounterIon Then
                     lCol = lCol + 1
-                    ControlContext.ReportPurity(lObj).Value = darrCompPurity(lCol)
+                    ControlContext.ReportPurity(oComponent).Value = darrCompPurity(lCol)
                 End If
             Next
 
@@ -461,7 +461,7 @@ Partial Public Class ChromRepIonX
     ''' Handles the Yes/No exclusion list in row 1. The column index is the component index.
     ''' </summary>
     Private Sub grdMain_AfterCellListCloseUp(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellEventArgs) Handles grdMain.AfterCellListCloseUp
-        Dim lObj As Object
+        Dim oComponent As Object
 
         Dim lCompCnt As Integer
 
@@ -509,12 +509,12 @@ Partial Public Class ChromRepIonX
             lCount = 0
             ' This uses the same non-counter-ion numbering as the purity update, so barrExComp(k)
             ' goes to the k-th such component.
-            For Each lObj In oFlow.ComponentList.Components
+            For Each oComponent In oFlow.ComponentList.Components
 
-                If Not lObj Like sCounterIon Then
+                If Not oComponent Like sCounterIon Then
                     lCount = lCount + 1
 
-                    ControlContext.ReportExComp(lObj).Value = CBool(barrExComp(lCount))
+                    ControlContext.ReportExComp(oComponent).Value = CBool(barrExComp(lCount))
                 End If
             Next
 
