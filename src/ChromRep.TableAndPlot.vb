@@ -85,6 +85,7 @@ Partial Public Class ChromRep
 
         'Column 1-? - Component data
 
+        Dim iPurity As Integer
         Dim iPeak As Integer
         Dim iArea As Integer
         Dim iComp As Integer
@@ -121,36 +122,36 @@ Partial Public Class ChromRep
                 Call DecorateCellsForNextRow("", True, HAlign.Right)
             End If
 
-            ' iPeak counts purity ranges here. Each range writes four rows, and a missing range
-            ' writes four blanks, so the rows below stay aligned with column 0.
-            For iPeak = 1 To lMaxNumPurity
+            ' Each purity range writes four rows, and a missing range writes four blanks, so the
+            ' rows below stay aligned with column 0.
+            For iPurity = 1 To lMaxNumPurity
                 ' Slot 0 of dimension 1 holds the number of ranges for this component. Slots 1 to
                 ' n hold start (1), end (2) and mass (3).
-                If iPeak <= darrPurity(iComp, 1, 0) Then 'we still had a purity range
+                If iPurity <= darrPurity(iComp, 1, 0) Then 'we still had a purity range
 
-                    Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, darrPurity(iComp, 1, iPeak)), False, True, HAlign.Right) 'pure start time
-                    Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, darrPurity(iComp, 2, iPeak)), False, True, HAlign.Right) 'pure end time
+                    Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, darrPurity(iComp, 1, iPurity)), False, True, HAlign.Right) 'pure start time
+                    Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, darrPurity(iComp, 2, iPurity)), False, True, HAlign.Right) 'pure end time
                     If darrPurity(iComp, 3, 0) > 0 Then
                         If darrPurity(iComp, 2, 0) / darrPurity(iComp, 3, 0) > 1 Then
                             ' When the range masses add up to more than the reference total in
                             ' darrPurity(iComp, 3, 0), each range is scaled down so their sum
                             ' equals that total. For example, a total pure quantity of 12 against
                             ' a total of 10 turns a range of 6 into 6 * 10 / 12 = 5.
-                            Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, darrPurity(iComp, 3, iPeak) * (darrPurity(iComp, 3, 0) / darrPurity(iComp, 2, 0))), False, True, HAlign.Right) 'pure mass
+                            Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, darrPurity(iComp, 3, iPurity) * (darrPurity(iComp, 3, 0) / darrPurity(iComp, 2, 0))), False, True, HAlign.Right) 'pure mass
                         Else
-                            Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, darrPurity(iComp, 3, iPeak)), False, True, HAlign.Right) 'pure mass 
+                            Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, darrPurity(iComp, 3, iPurity)), False, True, HAlign.Right) 'pure mass 
                         End If
                     Else
-                        Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, darrPurity(iComp, 3, iPeak)), False, True, HAlign.Right) 'pure mass 
+                        Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, darrPurity(iComp, 3, iPurity)), False, True, HAlign.Right) 'pure mass 
                     End If
                     If darrPurity(iComp, 3, 0) > 0 Then
                         If darrPurity(iComp, 2, 0) / darrPurity(iComp, 3, 0) > 1 Then
                             ' This uses the same scaling as the quantity row, so the yields of all
                             ' ranges add up to at most 100%. With the numbers above, the range
                             ' shows 100 * 5 / 10 = 50%.
-                            Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, 100 * darrPurity(iComp, 3, iPeak) * (darrPurity(iComp, 3, 0) / darrPurity(iComp, 2, 0)) / darrPurity(iComp, 3, 0)), False, True, HAlign.Right) 'pure recovery
+                            Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, 100 * darrPurity(iComp, 3, iPurity) * (darrPurity(iComp, 3, 0) / darrPurity(iComp, 2, 0)) / darrPurity(iComp, 3, 0)), False, True, HAlign.Right) 'pure recovery
                         Else
-                            Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, 100 * darrPurity(iComp, 3, iPeak) / darrPurity(iComp, 3, 0)), False, True, HAlign.Right) 'pure recovery
+                            Call DecorateCellsForNextRow(SigFigFormat(lSigFigs, lDispOrder, 100 * darrPurity(iComp, 3, iPurity) / darrPurity(iComp, 3, 0)), False, True, HAlign.Right) 'pure recovery
                         End If
                     Else
                         Call DecorateCellsForNextRow("-", False, True, HAlign.Right) 'pure recovery
@@ -162,7 +163,7 @@ Partial Public Class ChromRep
                     Next iPoint
 
                 End If
-            Next iPeak
+            Next iPurity
 
             If barrExComp(iComp) = False Then
                 If darrPurity(iComp, 3, 0) > 0 Then
