@@ -298,20 +298,20 @@ Partial Public Class ChromRep
     Private Sub CreateDropDownList()
 
         Dim vlValList As ValueList
-        Dim srtCaption As String = String.Empty
+        Dim sCaption As String = String.Empty
 
         'Set caption to the column caption if it exists
         With grdMain
             ' The value list is keyed by the column caption. An existing list is reused and
             ' emptied, so repeated builds do not add Yes and No twice.
-            srtCaption = .DisplayLayout.Bands(0).Columns(iCol).Header.Caption
+            sCaption = .DisplayLayout.Bands(0).Columns(iCol).Header.Caption
         End With
 
         With grdMain
-            If .DisplayLayout.ValueLists.Exists(srtCaption) = True Then
-                vlValList = .DisplayLayout.ValueLists(srtCaption)
+            If .DisplayLayout.ValueLists.Exists(sCaption) = True Then
+                vlValList = .DisplayLayout.ValueLists(sCaption)
             Else
-                vlValList = .DisplayLayout.ValueLists.Add(srtCaption)
+                vlValList = .DisplayLayout.ValueLists.Add(sCaption)
             End If
             vlValList.ValueListItems.Clear()
             vlValList.ValueListItems.Add(YES, YES)
