@@ -527,11 +527,11 @@ Partial Public Class ChromRep
 
             Dim oChartArea1 As New Infragistics.UltraChart.Resources.Appearance.ChartArea
             Dim oAxisX1 As New Infragistics.UltraChart.Resources.Appearance.AxisItem
-            Dim oAxislY1 As New Infragistics.UltraChart.Resources.Appearance.AxisItem
+            Dim oAxisY1 As New Infragistics.UltraChart.Resources.Appearance.AxisItem
             ' dMaxStream and dMinStream are filled by reference in ConvertArrayToDataTable, which
             ' must run first.
-            Call SetChartArea(oChartArea1, oAxisX1, oAxislY1, dMaxStream, dMinStream)
-            Call SetXYSeriesAndChartLayerAppearance(dtPlotData, oChartArea1, oAxisX1, oAxislY1)
+            Call SetChartArea(oChartArea1, oAxisX1, oAxisY1, dMaxStream, dMinStream)
+            Call SetXYSeriesAndChartLayerAppearance(dtPlotData, oChartArea1, oAxisX1, oAxisY1)
 
 
             .TitleBottom.Visible = True
