@@ -96,7 +96,7 @@ Partial Public Class ChromRep
 
         Dim darrStream(lNumPoints, 2) As Double 'array containing y data of one substream
         Dim darrStartPoint(1, 2) As Double 'array containing the x and y data of the start point of a portion of data
-        Dim darrEndPoint(1, 2) As Double 'array containing the x and y data of the start point of a portion of data
+        Dim darrEndPoint(1, 2) As Double 'array containing the x and y data of the end point of a portion of data
 
 
         For iComp = 1 To lNumComps
