@@ -642,7 +642,7 @@ Partial Public Class ChromRepIonX
         Dim tempTable As DataTable
         Dim tempRow As DataRow
         Dim ColumnLabel As String = String.Empty
-        Dim FirstPoint As Boolean = True
+        Dim FirstColumn As Boolean = True
 
         ' Both bounds start from point 1, so the ElseIf below cannot miss the first value.
         MaxTime = darrData(1, 0, 2)
@@ -676,13 +676,13 @@ Partial Public Class ChromRepIonX
             If barrExComp(lSeries) = False Then
 
                 ' If this is the first column then find the maximum value to define the axis later
-                If FirstPoint = True Then
+                If FirstColumn = True Then
                     ' For this column (the first column), read all the data and
                     ' find the maximum.
                     ' Do place a 'minimum'
                     MaxStream = darrData(1, 4 + lNumComps + (lSeries - 1), 2)
                     MinStream = darrData(1, 4 + lNumComps + (lSeries - 1), 2)
-                    FirstPoint = False
+                    FirstColumn = False
                 End If
 
                 ' point as label for x axis
