@@ -188,10 +188,10 @@ Partial Public Class ChromRep
 
                 xyseries1.Data.DataSource = dt
 
-                xyseries1.Data.ValueXColumn = CType("Time", String)
+                xyseries1.Data.ValueXColumn = "Time"
                 ' dt must have a "Time" column and a column named exactly like each non-excluded
                 ' component, or the series has no data to bind.
-                xyseries1.Data.ValueYColumn = CType(sarrCompNames(lSeries), String)
+                xyseries1.Data.ValueYColumn = sarrCompNames(lSeries)
 
                 ' The color is picked by component number, not by position among the plotted
                 ' series, so excluding a component does not shift the colors of the others.
@@ -324,7 +324,7 @@ Partial Public Class ChromRep
     Private Sub cboStream_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboStream.SelectedIndexChanged
         ' Same guard as for cboMain, compared against the stream index currently shown.
         If bUpdate = True Then Exit Sub
-        If sStreamIndex <> CStr(VB6.GetItemString(cboStream, cboStream.SelectedIndex)) Then
+        If sStreamIndex <> VB6.GetItemString(cboStream, cboStream.SelectedIndex) Then
             chtMain.Visible = False
             grdMain.Visible = False
             Display()

@@ -607,8 +607,8 @@ BuildPlot_Err:
                     ' Concentration columns follow the cumulative ones, starting at 4 + lNumComps.
                     ' For example, component 2 of 3 uses column 8. If every component is excluded,
                     ' MaxStream and MinStream keep the caller's values.
-                    MaxStream = CDbl(darrData(1, 4 + lNumComps + lSeries - 1, 2))
-                    MinStream = CDbl(darrData(1, 4 + lNumComps + lSeries - 1, 2))
+                    MaxStream = darrData(1, 4 + lNumComps + lSeries - 1, 2)
+                    MinStream = darrData(1, 4 + lNumComps + lSeries - 1, 2)
                     bFirst = False
                 End If
                 'Don't include the excluded components
@@ -620,7 +620,7 @@ BuildPlot_Err:
                 'Enter all values into relevant column of varaible name
                 For lPoint = 1 To lNumPoints
                     ' DataTable rows are 0-based while the data points are 1-based.
-                    dt.Rows(lPoint - 1)(sColumnName) = CDbl(darrData(lPoint, 4 + lNumComps + lSeries - 1, 2))
+                    dt.Rows(lPoint - 1)(sColumnName) = darrData(lPoint, 4 + lNumComps + lSeries - 1, 2)
                     'Find the current max and min
                     If dt.Rows(lPoint - 1)(sColumnName) > MaxStream Then
                         MaxStream = dt.Rows(lPoint - 1)(sColumnName)

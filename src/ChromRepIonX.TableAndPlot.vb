@@ -514,7 +514,7 @@ Partial Public Class ChromRepIonX
                 If Not oComponent Like sCounterIon Then
                     lCount = lCount + 1
 
-                    ControlContext.ReportExComp(oComponent).Value = CBool(barrExComp(lCount))
+                    ControlContext.ReportExComp(oComponent).Value = barrExComp(lCount)
                 End If
             Next
 

@@ -321,7 +321,7 @@ Partial Public Class ChromRepIonX
                             Case 1
                                 ' All rows are selected so the grid copy takes the whole table.
                                 ' The selection is cleared afterwards.
-                                grdMain.Selected.Rows.AddRange(CType(grdMain.Rows.All, Infragistics.Win.UltraWinGrid.UltraGridRow()))
+                                grdMain.Selected.Rows.AddRange(grdMain.Rows.All)
                                 grdMain.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.Copy)
                                 grdMain.Selected.Rows.Clear()
                             Case 2

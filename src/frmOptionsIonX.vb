@@ -29,7 +29,7 @@ Friend Class frmOptionsIonX
 		' Programmatic changes made by SetIntPure arrive with bUpdate raised and must not set
 		' bDirty.
 		If bUpdate Then Exit Sub
-		m_bIntPure = CBool(chkCalc5.CheckState = System.Windows.Forms.CheckState.Checked)
+		m_bIntPure = chkCalc5.CheckState = System.Windows.Forms.CheckState.Checked
 		bDirty = True
 	End Sub
 
