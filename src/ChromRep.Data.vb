@@ -350,10 +350,8 @@ Partial Public Class ChromRep
             Exit Function
 
         Catch ex As Exception
-            Dim sProcName As String
-            sProcName = "GetData"
             ' GetData is still False here, because it is set only by the final assignment.
-            DisplayError(sProcName)
+            DisplayError("GetData")
         End Try
     End Function
 	

@@ -144,8 +144,6 @@ Partial Public Class ChromRep
                     oApp.MSG("Start time: " & dStartTime & ", End time: " & dStopTime)
                     If GetData(dStartTime, dStopTime) Then
                         If bIsZoomed = True Then
-                            Dim oTmp As Infragistics.Win.UltraWinChart.UltraChart = Me.chtMain
-                            oTmp = Nothing
                             bIsZoomed = False
                         End If
                         ' The result is kept so that later calls with an unchanged selection know
@@ -161,9 +159,7 @@ Partial Public Class ChromRep
 
         Else
             If bIsPlotted = True Then
-                Dim oTmp As Infragistics.Win.UltraWinChart.UltraChart = chtMain
                 Call BuildReport()
-                oTmp = Nothing
 
             End If
 

@@ -260,8 +260,6 @@ Partial Public Class ChromRepIonX
                 If GetData(dStartTime, dEndTime) Then
 
                     If bIsZoomed Then
-                        With chtMain
-                        End With
                         bIsZoomed = False
                     End If
 
@@ -282,9 +280,7 @@ Partial Public Class ChromRepIonX
         Else
 
             If bIsPlotted = True Then
-                With chtMain
-                    BuildReport()
-                End With
+                BuildReport()
             End If
 
         End If

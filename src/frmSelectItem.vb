@@ -66,9 +66,7 @@ Friend Class frmSelectItem
         ' This event fires for the button losing its check as well, so only the newly checked one
         ' records its index.
         If eventSender.Checked Then
-            Dim Index As Short = optSelectItem.GetIndex(eventSender)
-
-            m_lSelectedItem = Index
+            m_lSelectedItem = optSelectItem.GetIndex(eventSender)
         End If
     End Sub
 
