@@ -135,7 +135,7 @@ Partial Public Class ChromRep
                 ' An empty or negative window, such as time 0 before any run, means there is no
                 ' data to report.
                 If dStopTime <= dStartTime Then
-                    MsgBox("The simulation has not been run!" + Chr(13) + Chr(10) + Chr(13) + Chr(10) + "Please run before opening.", vbExclamation + vbOKOnly, "No Report Data")
+                    MsgBox("The simulation has not been run!" + vbCrLf + vbCrLf + "Please run before opening.", vbExclamation + vbOKOnly, "No Report Data")
                     chtMain.Visible = False
                     grdMain.Visible = False
                     Cursor = Cursors.Default
@@ -198,7 +198,7 @@ Partial Public Class ChromRep
     End Function
 
   Private Sub F1_overall(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
-    ControlContext.Application.Simulation.ShowContextHelp("chmref", 630)
+    ControlContext.Application.Simulation.ShowContextHelp("chmref", lHelpID)
   End Sub
 
   ''' <summary>
