@@ -210,14 +210,14 @@ Friend Class frmOptions
 	Private Sub txtCalc1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtCalc1.KeyPress
 		Dim KeyAscii As Short = VB.Asc(eventArgs.KeyChar)
 		Select Case KeyAscii
-			Case 13 'Enter
+			Case System.Windows.Forms.Keys.Return
 				' The Or keeps bDirty set once any earlier edit has set it. Accepted range is
 				' 0.000000001 to 1.
 				bDirty = bDirty Or ChromShared.General.ValidDouble(txtCalc1, 0.000000001, 1, m_dZeroConc, "Options")
 				' A zero KeyAscii marks the key handled below, so Enter and Escape never reach the
 				' text box.
 				KeyAscii = 0
-			Case 27 'Escape
+			Case System.Windows.Forms.Keys.Escape
 				' Escape puts back the last stored value and drops the typed text.
 				txtCalc1.Text = CStr(m_dZeroConc)
 				KeyAscii = 0
@@ -236,10 +236,10 @@ Friend Class frmOptions
 	Private Sub txtCalc2_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtCalc2.KeyPress
 		Dim KeyAscii As Short = VB.Asc(eventArgs.KeyChar)
 		Select Case KeyAscii
-			Case 13 'Enter
+			Case System.Windows.Forms.Keys.Return
 				bDirty = bDirty Or ChromShared.General.ValidDouble(txtCalc2, 0.000000001, 1, m_dSolTol, "Options")
 				KeyAscii = 0
-			Case 27 'Escape
+			Case System.Windows.Forms.Keys.Escape
 				txtCalc2.Text = CStr(m_dSolTol)
 				KeyAscii = 0
 		End Select
@@ -255,11 +255,11 @@ Friend Class frmOptions
 	Private Sub txtCalc3_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtCalc3.KeyPress
 		Dim KeyAscii As Short = VB.Asc(eventArgs.KeyChar)
 		Select Case KeyAscii
-			Case 13 'Enter
+			Case System.Windows.Forms.Keys.Return
 				' Accepted range is 10 to 5000 iterations.
 				bDirty = bDirty Or ChromShared.General.ValidLong(txtCalc3, 10, 5000, m_lMaxIt, "Options")
 				KeyAscii = 0
-			Case 27 'Escape
+			Case System.Windows.Forms.Keys.Escape
 				txtCalc3.Text = CStr(m_lMaxIt)
 				KeyAscii = 0
 		End Select
@@ -275,11 +275,11 @@ Friend Class frmOptions
 	Private Sub txtCalc4_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtCalc4.KeyPress
 		Dim KeyAscii As Short = VB.Asc(eventArgs.KeyChar)
 		Select Case KeyAscii
-			Case 13 'Enter
+			Case System.Windows.Forms.Keys.Return
 				' Accepted range is 4 to 5000 intervals.
 				bDirty = bDirty Or ChromShared.General.ValidLong(txtCalc4, 4, 5000, m_lSimpInt, "Options")
 				KeyAscii = 0
-			Case 27 'Escape
+			Case System.Windows.Forms.Keys.Escape
 				txtCalc4.Text = CStr(m_lSimpInt)
 				KeyAscii = 0
 		End Select
@@ -299,12 +299,12 @@ Friend Class frmOptions
 	Private Sub txtCalc6_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtCalc6.KeyPress
 		Dim KeyAscii As Short = VB.Asc(eventArgs.KeyChar)
 		Select Case KeyAscii
-			Case 13 'Enter
+			Case System.Windows.Forms.Keys.Return
 				' The lower bound here is 0.0000000001, ten times smaller than for the other
 				' real-valued options.
 				bDirty = bDirty Or ChromShared.General.ValidDouble(txtCalc6, 0.0000000001#, 1, m_dPerturb, "Options")
 				KeyAscii = 0
-			Case 27 'Escape
+			Case System.Windows.Forms.Keys.Escape
 				txtCalc6.Text = CStr(m_dPerturb)
 				KeyAscii = 0
 		End Select
@@ -315,11 +315,11 @@ Friend Class frmOptions
 	Private Sub txtDisp1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtDisp1.KeyPress
 		Dim KeyAscii As Short = VB.Asc(eventArgs.KeyChar)
 		Select Case KeyAscii
-			Case 13 'Enter
+			Case System.Windows.Forms.Keys.Return
 				' Accepted range is 1 to 9.
 				bDirty = bDirty Or ChromShared.General.ValidLong(txtDisp1, 1, 9, m_lMagOrder, "Options")
 				KeyAscii = 0
-			Case 27 'Escape
+			Case System.Windows.Forms.Keys.Escape
 				txtDisp1.Text = CStr(m_lMagOrder)
 				KeyAscii = 0
 		End Select
