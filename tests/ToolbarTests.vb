@@ -4,10 +4,10 @@ Imports Microsoft.Win32
 Imports Infragistics.Win.UltraWinChart
 
 ''' <summary>
-''' The jobs of the toolbar, the chart, the options and the host window, each as its user does it,
-''' on both controls through the host stand-in.
+''' The toolbar, the chart, the options and the host window, used as their user uses them, on
+''' both controls through the host stand-in.
 ''' </summary>
-Public Class ToolbarJobTests
+Public Class ToolbarTests
     Inherits ReportTest
 
     Private Sub Press(ByVal sButton As String)

@@ -2,9 +2,9 @@ Imports Infragistics.Win.UltraWinGrid
 Imports Infragistics.Win.UltraWinChart
 
 ''' <summary>
-''' The jobs of the report, each as its user does it, on both controls through the host stand-in.
+''' Opening the report, as its user does it, on both controls through the host stand-in.
 ''' </summary>
-Public Class JobTests
+Public Class OpenReportTests
     Inherits ReportTest
 
     ' The ion-exchange sample's counter ion H has no column.

@@ -2,10 +2,10 @@ Imports Infragistics.Win.UltraWinGrid
 Imports Infragistics.Win.UltraWinChart
 
 ''' <summary>
-''' The jobs of the column and stream lists and of the table (jobs 2 to 7 and 17), each as
-''' its user does it: choosing in the lists, typing in the table's cells, choosing Yes or No.
+''' The column and stream lists and the table, used as their user uses them: choosing in the
+''' lists, typing in the table's cells, choosing Yes or No.
 ''' </summary>
-Public Class TableJobTests
+Public Class TableTests
     Inherits ReportTest
 
     ''' <summary>Makes the cell the active one, as a click on it does, and gives the table the focus.</summary>
