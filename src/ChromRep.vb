@@ -13,8 +13,8 @@ Partial Public Class ChromRep
     '*** Must be changed for plug-in controls. GUIDS must be unique for each unit ***
     Public Const ClassId As String = "98DF07E6-9078-417a-883F-F1CC64A45834"
     ''' <summary>
-    ''' These IDs must match the Guid and ComClass attribute arguments on the class. COM clients
-    ''' registered against them stop resolving if one changes without the others.
+    ''' These IDs must match the ComClass attribute arguments on the class. COM clients registered
+    ''' against them stop resolving if one changes without the others.
     ''' </summary>
     Public Const InterfaceId As String = "6E660E67-6133-457c-B9AD-2C9AFA177207"
     Public Const EventsId As String = "C970B246-17CC-4746-9E12-852F726D358B"
